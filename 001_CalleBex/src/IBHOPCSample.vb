@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
 
 Imports OpcRcw.Da
