@@ -78,8 +78,6 @@ namespace ZalnoNo
 
 		private void StartALVOVIKOpc_Click(object sender, System.EventArgs e)
 		{
-			Type typ;
-
 			OpcRcw.Da.OPCITEMDEF[] _ItemDef;
     
 			// The OPC update rate is in milliseconds. The server may revise it and returns the
@@ -102,11 +100,10 @@ namespace ZalnoNo
 			System.Guid RIID = typeof(OpcRcw.Da.IOPCItemMgt).GUID;
       
 			// create the OPC Server object
-			typ = Type.GetTypeFromProgID(ALVOVIK_OPCSERVER_NAME);
       
 			try
 			{
-				pIBHOPCServer = (OpcRcw.Da.IOPCServer) Activator.CreateInstance(typ);
+				pIBHOPCServer = (OpcRcw.Da.IOPCServer) Microsoft.VisualBasic.Interaction.CreateObject(ALVOVIK_OPCSERVER_NAME);
          
 				// The group is created with active state 0, so OnDataChange stays silent until the
 				// Active box is checked. The items are still added as active so that they report
@@ -203,7 +200,7 @@ namespace ZalnoNo
 						{
 							// The result entries lie back to back, so the second one starts one
 							// OPCITEMRESULT size past the first.
-							pResultsTemp = new System.IntPtr(pResultsTemp.ToInt32() + System.Runtime.InteropServices.Marshal.SizeOf(typeof(OpcRcw.Da.OPCITEMRESULT)));
+							pResultsTemp = new System.IntPtr(pResultsTemp.ToInt64() + System.Runtime.InteropServices.Marshal.SizeOf(typeof(OpcRcw.Da.OPCITEMRESULT)));
 
 							OpcRcw.Da.OPCITEMRESULT itemResult =
 								(OpcRcw.Da.OPCITEMRESULT) System.Runtime.InteropServices.Marshal.PtrToStructure(pResultsTemp,
@@ -377,9 +374,9 @@ namespace ZalnoNo
 			   // because we have the complete control over the lifetime
 			   // of the connectionpoint and the connectionpointcontainer
 			   // interface
-			   Marshal.ReleaseComObject(pIConnectionPoint);
+			   if (Marshal.IsComObject(pIConnectionPoint)) Marshal.ReleaseComObject(pIConnectionPoint);
 			   pIConnectionPoint = null;
-			   Marshal.ReleaseComObject(pIConnectionPointContainer);
+			   if (Marshal.IsComObject(pIConnectionPointContainer)) Marshal.ReleaseComObject(pIConnectionPointContainer);
 			   pIConnectionPointContainer = null;
 
 			   // release the reference to the unmanaged object
@@ -388,12 +385,12 @@ namespace ZalnoNo
 			   // the removegroup - method later.
 			   if (pIOPCAsyncIO2 != null) 
 			   {
-				   Marshal.ReleaseComObject(pIOPCAsyncIO2);
+				   if (Marshal.IsComObject(pIOPCAsyncIO2)) Marshal.ReleaseComObject(pIOPCAsyncIO2);
 				   pIOPCAsyncIO2 = null;
 			   }
 			   if (pIOPCGroupStateMgt != null)
 			   {
-				   Marshal.ReleaseComObject(pIOPCGroupStateMgt);
+				   if (Marshal.IsComObject(pIOPCGroupStateMgt)) Marshal.ReleaseComObject(pIOPCGroupStateMgt);
 				   pIOPCGroupStateMgt = null;
 			   }
 
@@ -411,12 +408,12 @@ namespace ZalnoNo
 			   // is force when we remove the reference on the application object
 			   if (pALVOVIKGroup != null)
 			   {
-				   Marshal.ReleaseComObject(pALVOVIKGroup);
+				   if (Marshal.IsComObject(pALVOVIKGroup)) Marshal.ReleaseComObject(pALVOVIKGroup);
 				   pALVOVIKGroup = null;
 			   }
 			   if (pIBHOPCServer != null)
 			   {
-				   Marshal.ReleaseComObject(pIBHOPCServer);
+				   if (Marshal.IsComObject(pIBHOPCServer)) Marshal.ReleaseComObject(pIBHOPCServer);
 				   pIBHOPCServer = null;
 			   }
 
@@ -431,7 +428,7 @@ namespace ZalnoNo
 			   TextBox_TimeStamp.Text = "";
 			   TextBox_ReadVal.Text = "";
 			   TextBox_WriteValue.Text = "0";
-			   TextBox_WriteValue.Text = "";
+			   TextBox_WriteResult.Text = "";
 			  
 			// deactivate the buttons which use the OPC-Server
 			 ReadFromOpc.Enabled = false;
