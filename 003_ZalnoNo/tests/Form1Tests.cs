@@ -1,4 +1,5 @@
 using System;
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using Xunit;
@@ -98,6 +99,14 @@ namespace ZalnoNo.Tests
 			Assert.False(form.ReadFromOpc.Enabled || form.WriteOpc.Enabled || form.ExitALVOVIKOpc.Enabled);
 			form.StartALVOVIKOpc.PerformClick();
 			Assert.True(form.ExitALVOVIKOpc.Enabled);
+		}
+
+		[Fact]
+		public void TimeStampTakesTheLowHalfAsUnsigned()
+		{
+			var ft = new OpcRcw.Da.FILETIME { dwHighDateTime = 30000000, dwLowDateTime = -1 };
+			MethodInfo toDateTime = typeof(Form1).GetMethod("OPCTimeToDateTime", BindingFlags.NonPublic | BindingFlags.Instance);
+			Assert.Equal(DateTime.FromFileTimeUtc(30000000L * 0x100000000L + 0xFFFFFFFFL), toDateTime.Invoke(form, new object[] { ft }));
 		}
 	}
 }
