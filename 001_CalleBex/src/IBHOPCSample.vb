@@ -41,18 +41,15 @@ Public Class IBHOPCSample
 
     Private Sub StartALVOVIKOpc_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartALVOVIKOpc.Click
         Try
-            Dim OPCServerType As Type
             'OPCItemError as array for returncode of additem
             Dim ItemRCs() As Integer
             Dim PercentRateDeadBand As Double
             Dim HandleGroup As GCHandle
             Dim HandleRevisedUpdateRate As GCHandle
 
-            'Get type from programm ID and create RenneTo.IBHOPC.1 
-            OPCServerType = Type.GetTypeFromProgID(("RenneTo.IBHOPC.DA.1"))
-            ' GetTypeFromProgID returns Nothing for an unregistered ProgID, and CreateInstance
-            ' then throws; the Catch below reports it.
-            m_IBHOPCServer = CType(Activator.CreateInstance(OPCServerType), OpcRcw.Da.IOPCServer)
+            'Create RenneTo.IBHOPC.DA.1 from its programm ID
+            ' CreateObject throws for an unregistered ProgID; the Catch below reports it.
+            m_IBHOPCServer = CType(CreateObject("RenneTo.IBHOPC.DA.1"), OpcRcw.Da.IOPCServer)
 
             Dim iRevisedUpdateRate As Integer = 0
 
@@ -136,7 +133,7 @@ Public Class IBHOPCSample
             If (ItemRCs(1) = 0) Then
                 ' The results form one contiguous array in itemDefs order, so the second entry
                 ' starts one OPCITEMRESULT size after the first.
-                pItem = New IntPtr(pItem.ToInt32 + Marshal.SizeOf(GetType(OPCITEMRESULT)))
+                pItem = New IntPtr(pItem.ToInt64 + Marshal.SizeOf(GetType(OPCITEMRESULT)))
                 data = CType(Marshal.PtrToStructure(pItem, GetType(OPCITEMRESULT)), OPCITEMRESULT)
                 iServerHandle2 = data.hServer
             Else
@@ -168,6 +165,7 @@ Public Class IBHOPCSample
             WriteOpc.Enabled = True
             ExitALVOVIKOpc.Enabled = True
             CheckBox_Active.Enabled = True
+            TextBox_WriteValue.ReadOnly = False
 
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -278,7 +276,7 @@ Public Class IBHOPCSample
             'clean up
             'Point
             m_ConnectionPoint.Unadvise(m_dwCookie)
-            Marshal.ReleaseComObject(m_ConnectionPoint)
+            If Marshal.IsComObject(m_ConnectionPoint) Then Marshal.ReleaseComObject(m_ConnectionPoint)
             m_ConnectionPoint = Nothing
 
             'Container
@@ -297,7 +295,7 @@ Public Class IBHOPCSample
             m_IBHOPCGroup = Nothing
 
             'IOPCServer
-            Marshal.ReleaseComObject(m_IBHOPCServer)
+            If Marshal.IsComObject(m_IBHOPCServer) Then Marshal.ReleaseComObject(m_IBHOPCServer)
             m_IBHOPCServer = Nothing
 
 
