@@ -565,6 +565,7 @@ Public Class IBHOPCSample
 
     Private Sub IBHOPCSample_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         TextBox_WriteValue.Text = "0"
+        CheckBox_Active.Enabled = False
     End Sub
 
 End Class

@@ -296,6 +296,7 @@ namespace ZalnoNo
 					int[] pTheErrorObject =new int[1];
 					// The count was 1, so the error array holds a single entry.
 					System.Runtime.InteropServices.Marshal.Copy(pErrors, pTheErrorObject,0 , 1);
+					Marshal.FreeCoTaskMem(pErrors);
 					if( pTheErrorObject[0] != 0)
 					{
 
@@ -343,6 +344,7 @@ namespace ZalnoNo
 
 						throw ex;
 					}
+					Marshal.FreeCoTaskMem(pErrors);
 
 				}
 				catch( Exception ex)
@@ -357,6 +359,7 @@ namespace ZalnoNo
 			
 			  IntPtr pError = System.IntPtr.Zero;
 			  ((OpcRcw.Da.IOPCItemMgt) pALVOVIKGroup).RemoveItems(2, ServerItem_HandleArray, out pError);
+			  Marshal.FreeCoTaskMem(pError);
 			  // Unchecking fires CheckBox_Active_CheckedChanged, which calls SetState through
 			  // pIOPCGroupStateMgt. That is why this must happen before the interface is released
 			  // below. If the box is already unchecked, no event fires.
@@ -435,6 +438,7 @@ namespace ZalnoNo
 			 WriteOpc.Enabled = false;
 			 ExitALVOVIKOpc.Enabled = false;
 			 StartALVOVIKOpc.Enabled = true;
+			 CheckBox_Active.Enabled = false;
 		}
 
 		private void CheckBox_Active_CheckedChanged(object sender, System.EventArgs e)
@@ -491,6 +495,12 @@ namespace ZalnoNo
 
 			try
 			{
+				// The server calls from its own threads; the controls are set on the form's thread.
+				if (InvokeRequired)
+				{
+					BeginInvoke(new Action(() => OnDataChange(dwTransid, hGroup, hrMasterquality, hrMastererror, dwCount, phClientItems, pvValues, pwQualities, pftTimeStamps, pErrors)));
+					return;
+				}
 				// dwCount entries arrive per call, and only the items that changed are included.
 				// An entry whose client handle is neither 1 nor 2 is ignored.
 				for ( int index = 0 ;index < dwCount ; index++ )
@@ -551,6 +561,11 @@ namespace ZalnoNo
 
 			try
 			{
+				if (InvokeRequired)
+				{
+					BeginInvoke(new Action(() => OnReadComplete(dwTransid, hGroup, hrMasterquality, hrMastererror, dwCount, phClientItems, pvValues, pwQualities, pftTimeStamps, pErrors)));
+					return;
+				}
 			
 				// The read requested a single item, so only entry 0 is examined.
 				if ( pErrors[0] == 0 )
@@ -584,6 +599,11 @@ namespace ZalnoNo
 		// write
 		public virtual void OnWriteComplete( int dwTransid, int hGroup, int hrMastererr, int dwCount, int[] pClienthandles, int[] pErrors) 
 		{
+			if (InvokeRequired)
+			{
+				BeginInvoke(new Action(() => OnWriteComplete(dwTransid, hGroup, hrMastererr, dwCount, pClienthandles, pErrors)));
+				return;
+			}
 
 			// Convert the value of Result in the human-readable MessageText
 			Control.CheckForIllegalCrossThreadCalls = false;
@@ -608,6 +628,7 @@ namespace ZalnoNo
 			ReadFromOpc.Enabled = false;
 			WriteOpc.Enabled = false;
 			ExitALVOVIKOpc.Enabled = false;
+			CheckBox_Active.Enabled = false;
 			TextBox_WriteValue.Text = "0";
 		}
 

@@ -10,11 +10,15 @@ namespace ZalnoNo.Tests
 	public class Form1Tests : IDisposable
 	{
 		readonly Form1 form = new Form1();
+		// Set when a box that a callback fills is changed off the form's own thread.
+		bool offUiThread;
 
 		public Form1Tests()
 		{
 			form.Show();
 			form.StartALVOVIKOpc.PerformClick();
+			foreach (TextBox box in new[] { form.TextBox_ReadVal, form.TextBox_WriteResult, form.TextBox_DataValue0 })
+				box.TextChanged += (s, e) => offUiThread |= form.InvokeRequired;
 		}
 
 		public void Dispose()
@@ -55,6 +59,7 @@ namespace ZalnoNo.Tests
 			Assert.Equal("1234", form.TextBox_ReadVal.Text);
 			Assert.Equal("Good", form.TextBox_ReadQuality.Text);
 			Assert.InRange(DateTime.Parse(form.TextBox_TimeStamp.Text), DateTime.UtcNow.AddMinutes(-1), DateTime.UtcNow);
+			Assert.False(offUiThread);
 		}
 
 		[Fact]
@@ -62,6 +67,7 @@ namespace ZalnoNo.Tests
 		{
 			Write("4321");
 			Assert.Equal("The operation succeeded.", form.TextBox_WriteResult.Text);
+			Assert.False(offUiThread);
 		}
 
 		[Fact]
@@ -82,6 +88,7 @@ namespace ZalnoNo.Tests
 			Assert.Equal("Good", form.TextBox_DataQuality1.Text);
 			Write("101");
 			Assert.True(WaitFor(() => form.TextBox_DataValue0.Text == "101"));
+			Assert.False(offUiThread);
 			form.CheckBox_Active.Checked = false;
 			Write("102");
 			Assert.False(WaitFor(() => form.TextBox_DataValue0.Text == "102"));
