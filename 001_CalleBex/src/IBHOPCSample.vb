@@ -74,6 +74,8 @@ Public Class IBHOPCSample
                                     0, _
                                     GetType(OpcRcw.Da.IOPCGroupStateMgt).GUID, _
                                     m_IBHOPCGroup)
+            HandleRevisedUpdateRate.Free()
+            HandleGroup.Free()
 
 
             'Get item management interface of group object
@@ -195,6 +197,7 @@ Public Class IBHOPCSample
             Dim ItemErrors() As Integer
             ItemErrors = New Integer(1) {}
             System.Runtime.InteropServices.Marshal.Copy(pItemErrors, ItemErrors, 0, 1)
+            Marshal.FreeCoTaskMem(pItemErrors)
             If ItemErrors(0) <> 0 Then
                 Dim ex As Exception = New Exception("Read Error")
                 Throw ex
@@ -227,6 +230,7 @@ Public Class IBHOPCSample
             Dim ItemErrors() As Integer
             ItemErrors = New Integer(1) {}
             System.Runtime.InteropServices.Marshal.Copy(pItemErrors, ItemErrors, 0, 1)
+            Marshal.FreeCoTaskMem(pItemErrors)
             If ItemErrors(0) <> 0 Then
                 ' Only a synchronous rejection is shown here; the outcome of an accepted write
                 ' comes in OnWriteComplete.
@@ -465,6 +469,11 @@ Public Class IBHOPCSample
 
     Public Sub OnDataChange(ByVal dwTransid As Integer, ByVal hGroup As Integer, ByVal hrMasterquality As Integer, ByVal hrMastererror As Integer, ByVal dwCount As Integer, ByVal phClientItems() As Integer, ByVal pvValues() As Object, ByVal pwQualities() As Short, ByVal pftTimeStamps() As FILETIME, ByVal pErrors() As Integer) Implements IOPCDataCallback.OnDataChange
         Try
+            ' The server calls from its own threads; the controls are set on the form's thread.
+            If InvokeRequired Then
+                BeginInvoke(New Action(Sub() OnDataChange(dwTransid, hGroup, hrMasterquality, hrMastererror, dwCount, phClientItems, pvValues, pwQualities, pftTimeStamps, pErrors)))
+                Return
+            End If
 
             ' Only the first two entries are read, and each is routed by its client handle,
             ' whatever its position. A lone change of MW2 arrives as dwCount 1 with handle 2 and
@@ -473,8 +482,8 @@ Public Class IBHOPCSample
                 If pErrors(0) = 0 Then
                     Dim opcTime As DateTime = OPCTimeToDateTime(pftTimeStamps(0))
                     If phClientItems(0) = 1 Then
-                        ' The cross-thread check is off only around the control assignments, so
-                        ' calls arriving off the UI thread do not raise InvalidOperationException.
+                        ' The cross-thread check is off only around the control assignments,
+                        ' which run on the form's thread (see above).
                         CheckForIllegalCrossThreadCalls = False
                         TextBox_DataValue0.Text = Convert.ToString(pvValues(0))
                         TextBox_DataQuality0.Text = GetOPCQualityText(pwQualities(0))
@@ -522,6 +531,10 @@ Public Class IBHOPCSample
     Public Sub OnReadComplete(ByVal dwTransid As Integer, ByVal hGroup As Integer, ByVal hrMasterquality As Integer, ByVal hrMastererror As Integer, ByVal dwCount As Integer, ByVal phClientItems() As Integer, ByVal pvValues() As Object, ByVal pwQualities() As Short, ByVal pftTimeStamps() As FILETIME, ByVal pErrors() As Integer) Implements IOPCDataCallback.OnReadComplete
 
         Try
+            If InvokeRequired Then
+                BeginInvoke(New Action(Sub() OnReadComplete(dwTransid, hGroup, hrMasterquality, hrMastererror, dwCount, phClientItems, pvValues, pwQualities, pftTimeStamps, pErrors)))
+                Return
+            End If
 
             If pErrors(0) = 0 Then
                 CheckForIllegalCrossThreadCalls = False
@@ -543,6 +556,10 @@ Public Class IBHOPCSample
     Public Sub OnWriteComplete(ByVal dwTransid As Integer, ByVal hGroup As Integer, ByVal hrMastererr As Integer, ByVal dwCount As Integer, ByVal pClienthandles() As Integer, ByVal pErrors() As Integer) Implements IOPCDataCallback.OnWriteComplete
 
         Try
+            If InvokeRequired Then
+                BeginInvoke(New Action(Sub() OnWriteComplete(dwTransid, hGroup, hrMastererr, dwCount, pClienthandles, pErrors)))
+                Return
+            End If
             Dim errorstring As String = ""
             ' Shows only single-item completions. GetErrorString turns the code, success included,
             ' into text in the iLocale_ID language.

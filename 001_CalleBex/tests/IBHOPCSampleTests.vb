@@ -9,10 +9,15 @@ Public Class IBHOPCSampleTests
     Implements IDisposable
 
     Private ReadOnly form As New IBHOPCSample()
+    ' Set when a box that a callback fills is changed off the form's own thread.
+    Private offUiThread As Boolean
 
     Public Sub New()
         form.Show()
         form.StartALVOVIKOpc.PerformClick()
+        For Each box As TextBox In {form.TextBox_ReadVal, form.TextBox_WriteResult, form.TextBox_DataValue0}
+            AddHandler box.TextChanged, Sub() offUiThread = offUiThread OrElse form.InvokeRequired
+        Next
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -51,12 +56,14 @@ Public Class IBHOPCSampleTests
         Assert.Equal("1234", form.TextBox_ReadVal.Text)
         Assert.Equal("GOOD", form.TextBox_ReadQuality.Text)
         Assert.InRange(DateTime.Parse(form.TextBox_TimeStamp.Text), DateTime.UtcNow.AddMinutes(-1), DateTime.UtcNow)
+        Assert.False(offUiThread)
     End Sub
 
     <Fact>
     Public Sub WriteShowsTheServersTextUntilTheValueIsEdited()
         Write("4321")
         Assert.Equal("The operation succeeded.", form.TextBox_WriteResult.Text)
+        Assert.False(offUiThread)
         form.TextBox_WriteValue.Text = "43210"
         Assert.Equal("", form.TextBox_WriteResult.Text)
         Assert.True(form.WriteOpc.Enabled)
@@ -78,6 +85,7 @@ Public Class IBHOPCSampleTests
         Assert.Equal("GOOD", form.TextBox_DataQuality1.Text)
         Write("101")
         Assert.True(WaitFor(Function() form.TextBox_DataValue0.Text = "101"))
+        Assert.False(offUiThread)
         form.CheckBox_Active.Checked = False
         Assert.Equal("", form.TextBox_DataValue0.Text & form.TextBox_DataQuality1.Text & form.TextBox_TimeStamp1.Text)
         Write("102")
