@@ -120,6 +120,7 @@ Public Class IBHOPCSample
             ItemRCs = New Integer(2) {}
             ' One HRESULT per item, in itemDefs order; only exactly 0 counts as success here.
             Marshal.Copy(pErrors, ItemRCs, 0, 2)
+            Marshal.FreeCoTaskMem(pErrors)
 
             Dim data As OPCITEMRESULT
             Dim pItem As IntPtr = pResult
@@ -128,6 +129,8 @@ Public Class IBHOPCSample
                 data = CType(Marshal.PtrToStructure(pItem, GetType(OPCITEMRESULT)), OPCITEMRESULT)
                 iServerHandle1 = data.hServer
             Else
+                Marshal.FreeCoTaskMem(pResult)
+                m_IBHOPCServer.RemoveGroup(iServerGroup, -1)
                 Dim ex As Exception = New Exception("Error adding Item")
                 Throw ex
             End If
@@ -139,6 +142,8 @@ Public Class IBHOPCSample
                 data = CType(Marshal.PtrToStructure(pItem, GetType(OPCITEMRESULT)), OPCITEMRESULT)
                 iServerHandle2 = data.hServer
             Else
+                Marshal.FreeCoTaskMem(pResult)
+                m_IBHOPCServer.RemoveGroup(iServerGroup, -1)
                 Dim ex As Exception = New Exception("Error adding Item")
                 Throw ex
             End If
@@ -146,7 +151,6 @@ Public Class IBHOPCSample
             ' Both result arrays are COM task memory that belongs to the caller once AddItems
             ' returns.
             Marshal.FreeCoTaskMem(pResult)
-            Marshal.FreeCoTaskMem(pErrors)
 
 
             'get Interface for IOPCAsyncIO2 for reading and writing values
@@ -266,16 +270,17 @@ Public Class IBHOPCSample
 
             ItemRCs = New Integer(2) {}
             Marshal.Copy(pErrors, ItemRCs, 0, 2)
-            ' Only the first item's code is checked. A non-zero code throws here, before Unadvise
-            ' and RemoveGroup run.
+            Marshal.FreeCoTaskMem(pErrors)
+            ' Only the first item's code is checked. A non-zero code unadvises and removes the
+            ' group, then throws here, before the references are released.
             If ItemRCs(0) = 0 Then
                 iServerHandle1 = 0
             Else
+                m_ConnectionPoint.Unadvise(m_dwCookie)
+                m_IBHOPCServer.RemoveGroup(iServerGroup, -1)
                 Dim ex As Exception = New Exception("Error while deleting first Item")
                 Throw ex
             End If
-
-            Marshal.FreeCoTaskMem(pErrors)
 
             'clean up
             'Point

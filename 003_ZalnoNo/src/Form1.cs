@@ -141,6 +141,7 @@ namespace ZalnoNo
 					catch (Exception ex)
 					{
 						MessageBox.Show(String.Format("Error advising callbacks:-{0}", ex.Message),  "Add group", MessageBoxButtons.OK, MessageBoxIcon.Error);
+						pIBHOPCServer.RemoveGroup(pServerGroupHandle, 0);
 						return;
 					}
 					// Add items: Create array of items
@@ -216,7 +217,7 @@ namespace ZalnoNo
 						}
 					
 						// The buttons are enabled only when both items were added. Otherwise Start
-						// stays enabled, and the group remains on the server.
+						// stays enabled, and the group is removed from the server.
 						if (( pErrors[0] == 0) && (pErrors[1] == 0 ))
 						{
 							ReadFromOpc.Enabled = true;
@@ -226,6 +227,10 @@ namespace ZalnoNo
 							CheckBox_Active.Enabled = true;
 							TextBox_WriteValue.Text = "0";
 						}// IF NO ERROR IN ADDITEMS  
+						else
+						{
+							pIBHOPCServer.RemoveGroup(pServerGroupHandle, 0);
+						}
 							
 					}
 					catch (Exception ex)
