@@ -83,16 +83,16 @@ namespace ZalnoNo
 			// The OPC update rate is in milliseconds. The server may revise it and returns the
 			// granted rate in pRevisedUpdateRate.
 			int iRequestedUpdateRate = 1000;    
-			int iTimebase = 1;    
+			int iClientGroupHandle = 1;    
 			int pRevisedUpdateRate;
 
 			float pPercentDeadBand = 0;
-			int dummy = 0;
+			int iTimeBias = 0;
 			// GCHandle.Alloc boxes a copy of the int, so the address handed to AddGroup points at
 			// that pinned box and not at the local. Both boxes hold zero and are freed in the
 			// finally below, after AddGroup has read them.
-			GCHandle pin   = GCHandle.Alloc(dummy,GCHandleType.Pinned);
-			GCHandle pin2  = GCHandle.Alloc(pPercentDeadBand ,GCHandleType.Pinned);
+			GCHandle pinTimeBias = GCHandle.Alloc(iTimeBias,GCHandleType.Pinned);
+			GCHandle pinPercentDeadBand = GCHandle.Alloc(pPercentDeadBand ,GCHandleType.Pinned);
 			
 			// AddGroup returns the group through IOPCItemMgt. The casts below query the same
 			// object for its other interfaces, and a failed cast throws into the catch that
@@ -114,9 +114,9 @@ namespace ZalnoNo
 					pIBHOPCServer.AddGroup(ALVOVIK_GROUP_NAME,	//Name
 						0,						// Active State
 						iRequestedUpdateRate,	// UpdateRate
-						iTimebase,				// Timebase
-						pin.AddrOfPinnedObject(),                   // Time Bias
-						pin2.AddrOfPinnedObject ()      ,     // Percent Deadband
+						iClientGroupHandle,				// Client Group Handle
+						pinTimeBias.AddrOfPinnedObject(),                   // Time Bias
+						pinPercentDeadBand.AddrOfPinnedObject ()      ,     // Percent Deadband
 						iLocale_ID,				// LocaleID
 						out pServerGroupHandle,	// Server Handle
 						out pRevisedUpdateRate,
@@ -270,10 +270,10 @@ namespace ZalnoNo
 				finally
 				{
 					// free the pinned memory
-					if( pin2.IsAllocated ) 
-						pin2.Free() ;
-					if( pin.IsAllocated ) 
-						pin.Free() ;
+					if( pinPercentDeadBand.IsAllocated ) 
+						pinPercentDeadBand.Free() ;
+					if( pinTimeBias.IsAllocated ) 
+						pinTimeBias.Free() ;
 				}
      
 
@@ -448,16 +448,16 @@ namespace ZalnoNo
 
 		private void CheckBox_Active_CheckedChanged(object sender, System.EventArgs e)
 		{
-			IntPtr pError = System.IntPtr.Zero;
+			IntPtr phClientGroup = System.IntPtr.Zero;
 			int    pRevisedUpdateRate = 0;
-			IntPtr S1 = System.IntPtr.Zero;
-		    IntPtr S2 = System.IntPtr.Zero;
-			IntPtr S3 = System.IntPtr.Zero;
-			IntPtr S4 = System.IntPtr.Zero;
-			int pTimeBias = 0;
+			IntPtr pRequestedUpdateRate = System.IntPtr.Zero;
+		    IntPtr pTimeBias = System.IntPtr.Zero;
+			IntPtr pPercentDeadband = System.IntPtr.Zero;
+			IntPtr pLCID = System.IntPtr.Zero;
+			int iActive = 0;
 			// The pinned int carries the new active flag to SetState. A value of 1 starts
 			// data-change callbacks and 0 stops them.
-			GCHandle pin   = GCHandle.Alloc(pTimeBias,GCHandleType.Pinned);
+			GCHandle pin   = GCHandle.Alloc(iActive,GCHandleType.Pinned);
 
 			if (CheckBox_Active.Checked == false) 
 			{
@@ -471,12 +471,12 @@ namespace ZalnoNo
 			{
 				// Under the OPC DA rules, the zero pointers leave the update rate and the other
 				// group settings unchanged. Only the active flag is changed.
-				pIOPCGroupStateMgt.SetState(S1,  //Update Rate
+				pIOPCGroupStateMgt.SetState(pRequestedUpdateRate,  //Update Rate
 
 											 out pRevisedUpdateRate,
 											 pin.AddrOfPinnedObject(),
-											 S2, S3, S4,
-											 pError );
+											 pTimeBias, pPercentDeadband, pLCID,
+											 phClientGroup );
 		
 			}
 			catch(Exception ex)
@@ -656,7 +656,7 @@ namespace ZalnoNo
 			// is negative, and adding it would subtract 2^32. Adding 1 to the high half first
 			// compensates. For example, high = 1 and low = -1 (all bits set) gives ((1+1) << 32) -
 			// 1 = 0x1FFFFFFFF.
-			long lTim = (long)ft.dwHighDateTime;
+			long lTim = ft.dwHighDateTime;
 
 			if (ft.dwLowDateTime >= 0)
 				lTim = (lTim << 32) + ft.dwLowDateTime;
