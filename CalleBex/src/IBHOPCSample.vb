@@ -43,39 +43,36 @@ Public Class IBHOPCSample
         Try
             'OPCItemError as array for returncode of additem
             Dim ItemRCs() As Integer
-            Dim PercentRateDeadBand As Double
-            Dim HandleGroup As GCHandle
-            Dim HandleRevisedUpdateRate As GCHandle
+            Dim HandlePercentDeadband As GCHandle
+            Dim HandleTimeBias As GCHandle
 
             'Create RenneTo.IBHOPC.DA.1 from its programm ID
             ' CreateObject throws for an unregistered ProgID; the Catch below reports it.
             m_IBHOPCServer = CType(CreateObject("RenneTo.IBHOPC.DA.1"), OpcRcw.Da.IOPCServer)
 
-            Dim iRevisedUpdateRate As Integer = 0
+            Dim iZero As Integer = 0
 
-            PercentRateDeadBand = 0.0
-            HandleRevisedUpdateRate = GCHandle.Alloc(iRevisedUpdateRate, GCHandleType.Pinned)
-            HandleGroup = GCHandle.Alloc(iRevisedUpdateRate, GCHandleType.Pinned)
+            HandleTimeBias = GCHandle.Alloc(iZero, GCHandleType.Pinned)
+            HandlePercentDeadband = GCHandle.Alloc(iZero, GCHandleType.Pinned)
 
             'Init/Add group on alvovik opc server
             iClientGrouphandle = 10
             ' The group starts inactive (0) with a requested rate of 1000 ms, so no OnDataChange
-            ' arrives until the check box activates it. By the OPC DA AddGroup argument order, the
-            ' two pinned zero boxes serve as time bias and percent deadband. iServerGroup receives
-            ' the handle later passed to RemoveGroup.
+            ' arrives until the check box activates it. Time bias and percent deadband are pinned
+            ' zeros. iServerGroup receives the handle later passed to RemoveGroup.
             m_IBHOPCServer.AddGroup("MyIBHOPCGroup", _
                                     0, _
                                     1000, _
                                     iClientGrouphandle, _
-                                    HandleRevisedUpdateRate.AddrOfPinnedObject, _
-                                    HandleGroup.AddrOfPinnedObject, _
+                                    HandleTimeBias.AddrOfPinnedObject, _
+                                    HandlePercentDeadband.AddrOfPinnedObject, _
                                     iLocale_ID, _
                                     iServerGroup, _
                                     0, _
                                     GetType(OpcRcw.Da.IOPCGroupStateMgt).GUID, _
                                     m_IBHOPCGroup)
-            HandleRevisedUpdateRate.Free()
-            HandleGroup.Free()
+            HandleTimeBias.Free()
+            HandlePercentDeadband.Free()
 
 
             'Get item management interface of group object
@@ -184,8 +181,8 @@ Public Class IBHOPCSample
         Try
 
             Dim CancelID As Integer
-            Dim itemReadarray As Integer() = New Integer(1) {}
-            itemReadarray(0) = iServerHandle1 '
+            Dim itemServerHandles As Integer() = New Integer(1) {}
+            itemServerHandles(0) = iServerHandle1 '
 
             Dim pResult As IntPtr = IntPtr.Zero
             Dim pItemErrors As IntPtr = IntPtr.Zero
@@ -196,7 +193,7 @@ Public Class IBHOPCSample
             iTransaction += 1
             ' Count 1 reads only the first slot (MW0). The value arrives later in OnReadComplete;
             ' pItemErrors only reports per item whether the request was accepted.
-            m_AsyncIO2.Read(1, itemReadarray, iTransaction, CancelID, pItemErrors)
+            m_AsyncIO2.Read(1, itemServerHandles, iTransaction, CancelID, pItemErrors)
 
             Dim ItemErrors() As Integer
             ItemErrors = New Integer(1) {}
@@ -218,8 +215,8 @@ Public Class IBHOPCSample
         Try
 
             Dim CancelID As Integer
-            Dim itemReadarray As Integer() = New Integer(1) {}
-            itemReadarray(0) = iServerHandle1 '
+            Dim itemServerHandles As Integer() = New Integer(1) {}
+            itemServerHandles(0) = iServerHandle1 '
 
             Dim values As Object() = New Object(1) {}
             ' The value goes as a string VARIANT, leaving conversion to the item's 16-bit type to
@@ -229,7 +226,7 @@ Public Class IBHOPCSample
             Dim pItemErrors As IntPtr = IntPtr.Zero
 
             iTransaction += 1
-            m_AsyncIO2.Write(1, itemReadarray, values, iTransaction, CancelID, pItemErrors)
+            m_AsyncIO2.Write(1, itemServerHandles, values, iTransaction, CancelID, pItemErrors)
 
             Dim ItemErrors() As Integer
             ItemErrors = New Integer(1) {}
@@ -256,16 +253,16 @@ Public Class IBHOPCSample
             ' removed. If the box is already unchecked, no event fires.
             CheckBox_Active.Checked = False
             Dim ItemRCs() As Integer
-            Dim itemReadarray As Integer() = New Integer(2) {}
-            itemReadarray(0) = iServerHandle1 '
-            itemReadarray(1) = iServerHandle2 '
+            Dim itemServerHandles As Integer() = New Integer(2) {}
+            itemServerHandles(0) = iServerHandle1 '
+            itemServerHandles(1) = iServerHandle2 '
 
 
             'remove item
             Dim pErrors As IntPtr = IntPtr.Zero
             m_IBHOPCItem.RemoveItems( _
                             2, _
-                            itemReadarray, _
+                            itemServerHandles, _
                             pErrors)
 
             ItemRCs = New Integer(2) {}
@@ -339,17 +336,17 @@ Public Class IBHOPCSample
     Private Sub CheckBox_Active_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckBox_Active.CheckedChanged
         Dim iUpdateRate As Integer = 1000
         Dim HandleActive As GCHandle
-        Dim HandleAgentID As GCHandle
+        Dim HandleLocaleID As GCHandle
         Dim HandleUpdateRate As GCHandle
         Dim HandleGroup As GCHandle
-        Dim iOPCAgentID As Integer = 0
-        Dim opcAgentID As Integer = 1033
+        Dim iActive As Integer = 0
+        Dim opcLocaleID As Integer = 1033
         Dim pTimeBias As IntPtr = System.IntPtr.Zero
         Dim pDeadband As IntPtr = System.IntPtr.Zero
 
         HandleUpdateRate = GCHandle.Alloc(iUpdateRate, GCHandleType.Pinned)
-        HandleAgentID = GCHandle.Alloc(opcAgentID, GCHandleType.Pinned)
-        HandleActive = GCHandle.Alloc(iOPCAgentID, GCHandleType.Pinned) 'false
+        HandleLocaleID = GCHandle.Alloc(opcLocaleID, GCHandleType.Pinned)
+        HandleActive = GCHandle.Alloc(iActive, GCHandleType.Pinned) 'false
         HandleGroup = GCHandle.Alloc(iClientGrouphandle, GCHandleType.Pinned)
 
         Try
@@ -370,7 +367,7 @@ Public Class IBHOPCSample
                                        HandleActive.AddrOfPinnedObject, _
                                        pTimeBias, _
                                        pDeadband, _
-                                       HandleAgentID.AddrOfPinnedObject(), _
+                                       HandleLocaleID.AddrOfPinnedObject(), _
                                        HandleGroup.AddrOfPinnedObject)
             Else
                 'Stop Agent
@@ -382,7 +379,7 @@ Public Class IBHOPCSample
                                          HandleActive.AddrOfPinnedObject, _
                                          pTimeBias, _
                                          pDeadband, _
-                                         HandleAgentID.AddrOfPinnedObject(), _
+                                         HandleLocaleID.AddrOfPinnedObject(), _
                                          HandleGroup.AddrOfPinnedObject)
 
                 'set textbox to nothing
@@ -401,7 +398,7 @@ Public Class IBHOPCSample
 
             ' Freed in Finally so the pinned boxes are released even when SetState throws.
             If HandleActive.IsAllocated Then HandleActive.Free()
-            If HandleAgentID.IsAllocated Then HandleAgentID.Free()
+            If HandleLocaleID.IsAllocated Then HandleLocaleID.Free()
             If HandleUpdateRate.IsAllocated Then HandleUpdateRate.Free()
             If HandleGroup.IsAllocated Then HandleGroup.Free()
 
