@@ -88,9 +88,8 @@ Public Class IBHOPCSample
             ' Client handles 1 and 2 are what OnDataChange compares to route values to the MW0 and
             ' MW2 boxes, so change both places together.
             itemDefs(0).hClient = 1
-            ' 18 is VT_UI2, so the server is asked to deliver each word as an unsigned 16-bit
-            ' VARIANT.
-            itemDefs(0).vtRequestedDataType = 18
+            ' VT_UI2 asks the server to deliver each word as an unsigned 16-bit VARIANT.
+            itemDefs(0).vtRequestedDataType = VarEnum.VT_UI2
             itemDefs(0).dwBlobSize = 0
             itemDefs(0).pBlob = IntPtr.Zero
 
@@ -99,7 +98,7 @@ Public Class IBHOPCSample
             itemDefs(1).szItemID = "Steuerung1.MW2"
             itemDefs(1).szAccessPath = ""
             itemDefs(1).bActive = 1
-            itemDefs(1).vtRequestedDataType = 18
+            itemDefs(1).vtRequestedDataType = VarEnum.VT_UI2
             itemDefs(1).dwBlobSize = 0
             itemDefs(1).pBlob = IntPtr.Zero
 
@@ -457,7 +456,7 @@ Public Class IBHOPCSample
     End Function
 
     Public Function OPCTimeToDateTime(ByVal ft As FILETIME) As DateTime
-        Dim lHighTDateTime As Long = CType(ft.dwHighDateTime, Long)
+        Dim lHighTDateTime As Long = ft.dwHighDateTime
         ' dwLowDateTime is a signed Integer, so it is masked to its unsigned 32 bits before
         ' adding. Without the mask a low word of -1 would subtract one instead of adding
         ' 4294967295. Example: high 1 and low -1 give 4294967296 + 4294967295 = 8589934591 ticks
@@ -465,8 +464,7 @@ Public Class IBHOPCSample
         Dim llDateTime As Long = (lHighTDateTime << 32) + (CLng(ft.dwLowDateTime) And &HFFFFFFFFL)
         ' FromFileTimeUtc keeps the result in UTC, so the text boxes show the server timestamp in
         ' UTC, not local time.
-        Dim t As DateTime = DateTime.FromFileTimeUtc(llDateTime)
-        Return t
+        Return DateTime.FromFileTimeUtc(llDateTime)
     End Function
 
     Public Sub OnDataChange(ByVal dwTransid As Integer, ByVal hGroup As Integer, ByVal hrMasterquality As Integer, ByVal hrMastererror As Integer, ByVal dwCount As Integer, ByVal phClientItems() As Integer, ByVal pvValues() As Object, ByVal pwQualities() As Short, ByVal pftTimeStamps() As FILETIME, ByVal pErrors() As Integer) Implements IOPCDataCallback.OnDataChange
