@@ -61,7 +61,7 @@ namespace handletia
                     }
             }
             }
-            catch (Exception i)
+            catch (Exception ex)
             {
             }
             try
@@ -76,12 +76,12 @@ namespace handletia
                     {
                         ExportAllSubItems(item, exportOption, exportPath);
                     }
-                    catch (Exception i)
+                    catch (Exception ex)
                     {
                     }
                 }
             }
-            catch (Exception i)
+            catch (Exception ex)
             {
             }
         }
